@@ -83,7 +83,8 @@ Public Class securitysim
 
         If Not txtconsole.Text = "" Then
             temp = prompt
-            queryx = Split(txtconsole.Text, vbCrLf)
+            ' Mono's TextBox ends a typed line with vbLf alone, so either line break splits.
+            queryx = Split(Replace(txtconsole.Text, vbCrLf, vbLf), vbLf)
             tlenprompt = Len(queryx(cntr))
             cntr = UBound(queryx)
 

@@ -1,0 +1,5 @@
+Module modexample
+    Sub Main()
+        Application.Run(New frmexample)
+    End Sub
+End Module
