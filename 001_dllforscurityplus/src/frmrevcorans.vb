@@ -29,9 +29,9 @@ Public Class frmrevcorans
         If dbread.HasRows = True Then
             dbread.Read()
             ' The sixth column of the question row holds the image file name, which is joined to
-            ' gstrpath1 with a backslash. If no row matches, no image is shown.
+            ' gstrpath1 with the system's path separator. If no row matches, no image is shown.
             strfile = CStr(dbread.Item(5))
-            piccorans.Image = System.Drawing.Image.FromFile(gstrpath1 & "\" & strfile)
+            piccorans.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(gstrpath1, strfile))
         End If
         dbread.Close()
 

@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 ''' Shared state for the forms. gcurqid picks the question row that every query here reads or
 ''' updates.
 ''' </summary>
-Module modcon
+Public Module modcon
     Public gstrpath As String
     Public gstrpath1 As String
     Public con As OleDbConnection
