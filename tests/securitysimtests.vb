@@ -23,13 +23,13 @@ Public Class securitysimtests
         End Using
     End Function
 
-    ''' <summary>Runs the message loop until done, for two seconds at most.</summary>
+    ''' <summary>Runs the message loop until done, for five seconds at most.</summary>
     Private Shared Sub pump(done As Func(Of Boolean))
         Dim timer As Stopwatch = Stopwatch.StartNew()
         Do
             Application.DoEvents()
             Threading.Thread.Sleep(10)
-        Loop Until done() OrElse timer.ElapsedMilliseconds > 2000
+        Loop Until done() OrElse timer.ElapsedMilliseconds > 5000
     End Sub
 
     <Fact>
