@@ -1,7 +1,7 @@
 Imports dllforscurityplus
 
 ''' <summary>
-''' The caller's part: example.exe DATABASE_FOLDER PICTURE_FOLDER QUESTION_ID opens the database,
+''' The caller's part: dllforscurityplusexample.exe DATABASE_FOLDER PICTURE_FOLDER QUESTION_ID opens the database,
 ''' stores the learner's answer to the question and shows its correct answer.
 ''' </summary>
 Module modexample

@@ -4,7 +4,7 @@
 Public Class frmexample
     Inherits Form
 
-    Public ReadOnly Securitysim1 As New secsimulator.securitysim
+    Private ReadOnly Securitysim1 As New secsimulator.securitysim
 
     Public Sub New()
         Text = "Command console"
