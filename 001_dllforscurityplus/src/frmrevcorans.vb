@@ -26,14 +26,18 @@ Public Class frmrevcorans
         Dim cmddb As New OleDb.OleDbCommand(("select * from waptypeques where qid=" & gcurqid), con)
         Dim dbread As OleDb.OleDbDataReader = cmddb.ExecuteReader
 
-        If dbread.HasRows = True Then
-            dbread.Read()
-            ' The sixth column of the question row holds the image file name, which is joined to
-            ' gstrpath1 with the system's path separator. If no row matches, no image is shown.
-            strfile = CStr(dbread.Item(5))
-            piccorans.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(gstrpath1, strfile))
-        End If
-        dbread.Close()
+        Try
+            If dbread.HasRows = True Then
+                dbread.Read()
+                ' The sixth column of the question row holds the image file name, which is joined to
+                ' gstrpath1 with the system's path separator. If no row matches, no image is shown.
+                strfile = CStr(dbread.Item(5))
+                piccorans.Image = System.Drawing.Image.FromFile(System.IO.Path.Combine(gstrpath1, strfile))
+            End If
+        Finally
+            ' Closed even when the picture fails to load, so the shared connection is free again.
+            dbread.Close()
+        End Try
 
     End Sub
 
