@@ -29,10 +29,7 @@ Public Class securitysim
     End Sub
 
     Private Sub txtconsole_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtconsole.KeyPress
-        Dim strline As String
-        strline = txtconsole.Text
-
-        If e.KeyChar = Chr(13) Then ' When enter key has been pressed
+        If e.KeyChar = ControlChars.Cr Then ' When enter key has been pressed
             query_rec = fetchcommand_typed() 'to separate the command fromt console
             If command_check(query_rec) Then 'when command is given
                 strbuffer = txtconsole.Text
@@ -71,21 +68,13 @@ Public Class securitysim
 
     Private Function fetchcommand_typed() As String
         'to extract command typed by the user
-        Dim promptposition As Integer
         Dim queryx() As String
         Dim cntr As Integer = 0
-        Dim temp As String
-        Dim tlenprompt As Integer = 0
         Dim len_record As Integer = 0
 
-        temp = ""
-        promptposition = 0
-
         If Not txtconsole.Text = "" Then
-            temp = prompt
             ' Mono's TextBox ends a typed line with vbLf alone, so either line break splits.
             queryx = Split(Replace(txtconsole.Text, vbCrLf, vbLf), vbLf)
-            tlenprompt = Len(queryx(cntr))
             cntr = UBound(queryx)
 
 
@@ -97,14 +86,14 @@ Public Class securitysim
                 ' Right(..., 3) = "dir". This assumes the prompt starts the line, but InStr only
                 ' checks that it occurs somewhere in it.
                 len_record = Len(queryx(cntr)) - Len(prompt)
-                If InStr(queryx(UBound(queryx)), temp) <> 0 Then
+                If InStr(queryx(UBound(queryx)), prompt) <> 0 Then
                     query_rec = Strings.Right(queryx(UBound(queryx)), len_record)
                 Else
                     query_rec = ""
                 End If
             Else
                 len_record = Len(queryx(cntr - 1)) - Len(prompt)
-                If InStr(queryx(UBound(queryx) - 1), temp) <> 0 Then
+                If InStr(queryx(UBound(queryx) - 1), prompt) <> 0 Then
                     query_rec = Strings.Right(queryx(UBound(queryx) - 1), len_record)
                 Else
                     query_rec = ""
@@ -180,21 +169,15 @@ Public Class securitysim
 
 
     Private Function display_md5details() As String
-        Dim details As String
-        details = "MD5(myfile) gives the hexadecimal : e4d909c290d0fb1ca068ffaddf22cbd0"
-        display_md5details = details
+        display_md5details = "MD5(myfile) gives the hexadecimal : e4d909c290d0fb1ca068ffaddf22cbd0"
     End Function
 
     Private Function display_directory_details() As String
-        Dim details As String
-        details = "Following 3 files are available in the directory" & vbCrLf & "myfile" & vbCrLf & "md5sum" & vbCrLf & "sha1sum"
-        display_directory_details = details
+        display_directory_details = "Following 3 files are available in the directory" & vbCrLf & "myfile" & vbCrLf & "md5sum" & vbCrLf & "sha1sum"
     End Function
 
     Private Function display_sha1details() As String
-        Dim details As String
-        details = "SHA1(myfile) gives the hexadecimal : de9f2c7fd25e1b3afad3e85a0bd17d9b100db4b3"
-        display_sha1details = details
+        display_sha1details = "SHA1(myfile) gives the hexadecimal : de9f2c7fd25e1b3afad3e85a0bd17d9b100db4b3"
     End Function
 
 End Class
