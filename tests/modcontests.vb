@@ -7,8 +7,9 @@ Imports dllforscurityplus
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Jobs 1 to 3, through modcon and frmrevcorans as the example joins them, on a database made from
-''' the shipped schema in a temporary folder.
+''' Opening the database, storing the answer and the correct-answer window, through modcon and
+''' frmrevcorans as the example joins them, on a database made from the shipped schema in a
+''' temporary folder.
 ''' </summary>
 Public Class modcontests
 

@@ -2,7 +2,7 @@ Imports Xunit
 Imports secsimulatorexample
 
 ''' <summary>
-''' Job 4: the example's console, typed into as a user types (keys into the focused control).
+''' The command console in the example, typed into as a user types (keys into the focused control).
 ''' </summary>
 Public Class securitysimtests
 

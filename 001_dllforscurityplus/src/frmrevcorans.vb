@@ -23,7 +23,7 @@ Public Class frmrevcorans
   
     Private Sub fetch_coransimage()
         Dim strfile As String = ""
-        Dim cmddb As New OleDb.OleDbCommand(("select * from waptypeques where qid=" & gcurqid), con)
+        Dim cmddb As New OleDb.OleDbCommand("select * from waptypeques where qid=" & gcurqid, con)
         Dim dbread As OleDb.OleDbDataReader = cmddb.ExecuteReader
 
         Try

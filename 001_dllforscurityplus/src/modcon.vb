@@ -172,7 +172,7 @@ Public Module modcon
                 If useranswser <> "" Then
                     useranswser = Trim(useranswser)
                     ' Drops the trailing "#". For example, "m1#yes#m2#no#" becomes "m1#yes#m2#no".
-                    useranswser = Left(useranswser, (Len(useranswser) - 1))
+                    useranswser = Left(useranswser, Len(useranswser) - 1)
                     cmd = New OleDbCommand("update waptypeques set userans=? where qid=" & gcurqid, con)
                     cmd.Parameters.AddWithValue("@userans", useranswser)
                     cmd.ExecuteNonQuery()
